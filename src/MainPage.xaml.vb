@@ -67,7 +67,7 @@ NotInheritable Partial Class MainPage
     ''' OnNavigatedTo()をオーバーライドしたイベントプロシージャ
     ''' </summary>
     ''' <param name="e"></param>
-    Protected Overrides Sub OnNavigatedTo(e As Navigation.NavigationEventArgs)
+    Protected Overrides Async Sub OnNavigatedTo(e As Navigation.NavigationEventArgs)
 
         ' 設定変更のイベントを登録する
         mySetting = Windows.UI.ApplicationSettings.SettingsPane.GetForCurrentView
@@ -76,6 +76,20 @@ NotInheritable Partial Class MainPage
 
         ' データを更新する
         DataShow()
+
+        ' カメラを取得する
+        myCamera = Await Windows.Devices.Enumeration.DeviceInformation.FindAllAsync(Windows.Devices.Enumeration.DeviceClass.VideoCapture)
+        If myCamera.Count = 0 Then
+            ErrorShow()
+        Else
+            For Each myDevice In myCamera
+                cameraComboBox.Items.Add(myDevice.Name)
+            Next
+        End If
+
+        ' 緯度経度の取得を開始する
+        myGeolocator = New Geolocator
+        AddHandler myGeolocator.PositionChanged, AddressOf myGeolocator_PositionChanged
 
 
         MyBase.OnNavigatedTo(e)
@@ -166,7 +180,7 @@ NotInheritable Partial Class MainPage
 
     Private Async Sub DataShow()
         'pic以下の画像すべてを取得する
-        Dim myFolder = Await StorageFolder.GetFolderFromPathAsync(KnownFolders.PicturesLibrary.Path & "\ImageDiary")
+        Dim myFolder = Await KnownFolders.PicturesLibrary.CreateFolderAsync("ImageDiary", CreationCollisionOption.OpenIfExists)
 
         Dim images As New List(Of String)
         Dim myImageList = Await myFolder.GetFilesAsync()

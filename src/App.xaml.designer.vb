@@ -1,0 +1,27 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>  _
+Partial Public NotInheritable Class App
+    Inherits Global.Windows.UI.Xaml.Application
+
+    '''<summary>
+    '''InitializeComponent 呼び出す必要がある手動で作成された関数。 
+    '''</summary>
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = true
+        Dim resourceLocater As Global.System.Uri = New Global.System.Uri("ms-appx:///App.xaml")
+        Global.Windows.UI.Xaml.Application.LoadComponent(Me, resourceLocater, Global.Windows.UI.Xaml.Controls.Primitives.ComponentResourceLocation.Application)
+    End Sub
+
+    '''<summary>
+    '''アプリケーションのエントリ ポイント。
+    '''</summary>
+    Public Shared Sub Main(ByVal args As String())
+        Global.Windows.UI.Xaml.Application.Start(Sub(p)
+                                                     Dim app As New App()
+                                                 End Sub)
+    End Sub
+
+    Private _contentLoaded As Boolean
+End Class
