@@ -100,6 +100,10 @@ Namespace Windows.UI.Xaml
             Dim words = line.Split(" "c, 3)
             Dim target = If(words.Length > 1, Shown().FirstOrDefault(Function(x) x.Name = words(1)), Nothing)
             Dim index As Integer, latitude, longitude As Double
+            ' A light-dismiss popup closes when the user acts outside it.
+            For Each popup In Window.Current.Popups.ToList
+                If popup.IsLightDismissEnabled AndAlso Not TryCast(popup.Child, UserControl)?.Elements.Contains(target) Then popup.IsOpen = False
+            Next
             If words(0) = "tap" AndAlso TypeOf target Is Button Then
                 If DirectCast(target, Button).IsEnabled Then DirectCast(target, Button).Tap() Else Console.WriteLine(words(1) & " is disabled: nothing happens")
             ElseIf words(0) = "type" AndAlso TypeOf target Is TextBox Then

@@ -213,7 +213,6 @@ Namespace Windows.UI.Xaml.Controls.Primitives
 
     Public Enum ComponentResourceLocation
         Application = 0
-        Nested = 1
     End Enum
 
     Public Class Selector
