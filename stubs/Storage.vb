@@ -37,11 +37,11 @@ Namespace Windows.Storage
         Private Function Target(desiredName As String, options As CreationCollisionOption) As String
             Dim result = IO.Path.Combine(Path, desiredName)
             Dim number = 1
-            While options = CreationCollisionOption.GenerateUniqueName AndAlso (File.Exists(result) OrElse Directory.Exists(result))
+            While options = CreationCollisionOption.GenerateUniqueName AndAlso IO.Path.Exists(result)
                 number += 1
                 result = IO.Path.Combine(Path, $"{IO.Path.GetFileNameWithoutExtension(desiredName)} ({number}){IO.Path.GetExtension(desiredName)}")
             End While
-            If options = CreationCollisionOption.FailIfExists AndAlso (File.Exists(result) OrElse Directory.Exists(result)) Then
+            If options = CreationCollisionOption.FailIfExists AndAlso IO.Path.Exists(result) Then
                 Throw New IOException("Cannot create a file when that file already exists: " & desiredName)
             End If
             Return result
