@@ -35,7 +35,9 @@ Public NotInheritable Class DataShowPage
 
         If myImageFile IsNot Nothing Then
             Dim showBmp As New BitmapImage
-            showBmp.SetSource(Await myImageFile.OpenReadAsync())
+            Using myStream = Await myImageFile.OpenReadAsync()
+                showBmp.SetSource(myStream)
+            End Using
             ShowImage.Source = showBmp
         End If
 

@@ -191,7 +191,7 @@ NotInheritable Partial Class MainPage
                 images.Add(Path.GetFileNameWithoutExtension(myItem.Path) & ".jpg")
             Next
         Else
-            fileListBox.Items.Clear()
+            fileListBox.ItemsSource = Nothing
         End If
 
         'リストボックスに画像ファイル名を設定
@@ -225,6 +225,7 @@ NotInheritable Partial Class MainPage
             Me.AppBar1.Visibility = Visibility.Visible
 
             'カメラの初期化及びMediaCaptureの生成
+            If Me.myMediaCapture IsNot Nothing Then Me.myMediaCapture.Dispose()
             Me.myMediaCapture = New MediaCapture
             Dim settings = New MediaCaptureInitializationSettings()
             ' SelectedIndex is used directly as an index into myCamera, so the combo box items
@@ -238,12 +239,12 @@ NotInheritable Partial Class MainPage
             Await myMediaCapture.StartPreviewAsync()
 
             ' This line is reached only when initialization and preview both succeed. On any
-            ' failure the empty Catch leaves the shutter button in its previous state.
+            ' failure the Catch disables the shutter button.
             shutterButton.IsEnabled = True
 
             'すでに初期化されていたら
         Catch
-
+            shutterButton.IsEnabled = False
         End Try
 
     End Sub
@@ -266,7 +267,7 @@ NotInheritable Partial Class MainPage
         Dim file As StorageFile = Await myFolder.CreateFileAsync(DateTime.Now.ToString("yyyy年MM月dd日HH時mm分ss秒") & "-" & myLatitude & "-" & myLongitude & ".jpg")
 
         'ファイル名変更
-        saveImageFileName = DateTime.Now.ToString("yyyy年MM月dd日HH時mm分ss秒") & "-" & myLatitude & "-" & myLongitude & ".jpg"
+        saveImageFileName = Path.GetFileName(file.Path)
 
         'フォトプロパティを取得
         Dim properties As New Windows.Media.MediaProperties.ImageEncodingProperties
@@ -286,7 +287,9 @@ NotInheritable Partial Class MainPage
         Index = myPictureFiles.Count
 
         saveBmp = New BitmapImage
-        saveBmp.SetSource(Await myPictureFiles(Index - 1).OpenReadAsync())
+        Using myStream = Await myPictureFiles(Index - 1).OpenReadAsync()
+            saveBmp.SetSource(myStream)
+        End Using
         Image1.Source = saveBmp
 
         ' Saving is enabled only after a capture, because saveButton_Click builds both the XML
@@ -360,7 +363,7 @@ NotInheritable Partial Class MainPage
                 saveComment.Add(Path.GetFileNameWithoutExtension(myItem.Path) & ".xml")
             Next
         Else
-            fileListBox.Items.Clear()
+            fileListBox.ItemsSource = Nothing
         End If
 
         'リストボックスに画像ファイル名を設定

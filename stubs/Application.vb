@@ -24,13 +24,17 @@ Namespace Windows.UI.Xaml
         ''' <summary>Launches the app, runs the user's commands until `exit` or the end of input, then suspends it.</summary>
         Public Shared Sub Start(callback As ApplicationInitializationCallback)
             Window.Current = New Window
+            Dim thread As New WindowThread
+            Threading.SynchronizationContext.SetSynchronizationContext(thread)
             Devices.Geolocation.Geolocator.All.Clear()
             callback(Nothing)
             current.OnLaunched(New ApplicationModel.Activation.LaunchActivatedEventArgs)
+            thread.RunPosted()
             PrintWindow()
             Dim line = Console.ReadLine()
             While line IsNot Nothing AndAlso line.Trim <> "exit"
                 Execute(line.Trim)
+                thread.RunPosted()
                 PrintWindow()
                 line = Console.ReadLine()
             End While
@@ -119,6 +123,23 @@ Namespace Windows.UI.Xaml
             Else
                 Console.WriteLine("cannot do: " & line)
             End If
+        End Sub
+    End Class
+
+    ''' <summary>The window's thread: what is posted to it, such as an async handler's unhandled exception, runs
+    ''' after the current step, so that exception ends the app as on Windows.</summary>
+    Friend NotInheritable Class WindowThread
+        Inherits Threading.SynchronizationContext
+        Private ReadOnly posted As New Queue(Of Action)
+
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            posted.Enqueue(Sub() d(state))
+        End Sub
+
+        Friend Sub RunPosted()
+            While posted.Count > 0
+                posted.Dequeue()()
+            End While
         End Sub
     End Class
 

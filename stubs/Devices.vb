@@ -80,8 +80,15 @@ Namespace Windows.Media.Capture
     End Class
 
     Public NotInheritable Class MediaCapture
+        Implements IDisposable
         Friend Camera As String
         Friend Previewing As Boolean
+
+        ''' <summary>Releases the camera: the preview stops and no photo can be taken.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Camera = Nothing
+            Previewing = False
+        End Sub
 
         Public Function InitializeAsync(mediaCaptureInitializationSettings As MediaCaptureInitializationSettings) As Task
             Camera = mediaCaptureInitializationSettings.VideoDeviceId

@@ -221,7 +221,7 @@ Namespace Windows.UI.Xaml.Controls.Primitives
         Private index As Integer = -1
 
         Public Event SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
-        Public ReadOnly Property Items As New List(Of Object)
+        Public ReadOnly Property Items As New ItemCollection(Me)
 
         ''' <summary>Replaces the items; a selection is cleared, and SelectionChanged raised, as Windows does.</summary>
         Public Property ItemsSource As Object
@@ -229,9 +229,12 @@ Namespace Windows.UI.Xaml.Controls.Primitives
                 Return source
             End Get
             Set(value As Object)
-                source = value
+                source = Nothing
                 Items.Clear()
-                If value IsNot Nothing Then Items.AddRange(DirectCast(value, IEnumerable).Cast(Of Object))
+                For Each item In If(DirectCast(value, IEnumerable), {})
+                    Items.Add(item)
+                Next
+                source = value
                 SelectedIndex = -1
             End Set
         End Property
@@ -258,6 +261,21 @@ Namespace Windows.UI.Xaml.Controls.Primitives
                 Return $" items=[{String.Join(", ", Items)}] selected={index}"
             End Get
         End Property
+    End Class
+
+    ''' <summary>The items of a Selector: while an ItemsSource is set, they are cleared only through it, as on Windows.</summary>
+    Public NotInheritable Class ItemCollection
+        Inherits ObjectModel.Collection(Of Object)
+        Private ReadOnly owner As Selector
+
+        Friend Sub New(owner As Selector)
+            Me.owner = owner
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            If owner.ItemsSource IsNot Nothing Then Throw New InvalidOperationException("Items cannot change while ItemsSource is in use.")
+            MyBase.ClearItems()
+        End Sub
     End Class
 
     Public NotInheritable Class Popup
@@ -306,7 +324,6 @@ Namespace Windows.UI.Xaml.Media.Imaging
         ''' <summary>Takes the picture from the stream; the window shows which file it came from.</summary>
         Public Sub SetSource(streamSource As FileStream)
             File = streamSource.Name
-            streamSource.Dispose()
         End Sub
     End Class
 

@@ -46,8 +46,10 @@ Public Class AppTests
     End Sub
 
     <Fact>
-    Sub FirstStartShowsAnEmptyList()
-        Assert.Contains("items=[]", Line(Run()(0), "fileListBox"))
+    Sub FirstStartAndBackButtonShowAnEmptyList()
+        Dim printed = Run("tap backButton")
+        Assert.Contains("items=[]", Line(printed(0), "fileListBox"))
+        Assert.Contains("items=[]", Line(printed(1), "fileListBox"))
     End Sub
 
     <Fact>
