@@ -28,7 +28,7 @@ Public NotInheritable Partial Class App
 
         ' Runs on every launch, including when the window already has content, so
         ' CommandsRequested can gain one handler per launch.
-        SettinsgLoad()
+        SettingsLoad()
 
         ' ウィンドウに既にコンテンツが表示されている場合は、アプリケーションの初期化を繰り返さずに、
         ' ウィンドウがアクティブであることだけを確認してください
@@ -76,7 +76,7 @@ Public NotInheritable Partial Class App
 
 
     ' SettingCharmの呼び出し
-    Public Sub SettinsgLoad()
+    Public Sub SettingsLoad()
         Dim mySettingsPane As Windows.UI.ApplicationSettings.SettingsPane
         mySettingsPane = Windows.UI.ApplicationSettings.SettingsPane.GetForCurrentView()
         AddHandler mySettingsPane.CommandsRequested, AddressOf onCommandsRequested
